@@ -219,10 +219,10 @@ Public Class clProgramm
     VersionAPI = New clVersion
   End Sub
 
-  Public Sub New(ProgrammID As Integer)
+  Public Sub New(ProgrammID As Integer, Optional obj As clAPIProgramm = Nothing)
     VersionAPI = New clVersion
 
-    GetDataFormAPIObject(APIGetProgramm(ProgrammID))
+    GetDataFormAPIObject(If(obj, APIGetProgramm(ProgrammID)))
     prioritaet = GetProgrammPrioritaet(ProgrammID)
     VersionAPI.Released = APIGetMaxOnlineVersion(ProgrammID, Version_Art.Veröffentlicht)
     If BetaDownload Then

@@ -187,7 +187,7 @@ Public Class frmDownload
             lblGeschcapt.Visible = True
             Me.Cursor = Cursors.WaitCursor
 
-            Dim myRequest As WebRequest = WebRequest.Create(myLink)
+            Dim myRequest As WebRequest = Net.WebRequest.Create(myLink)
             ServicePointManager.SecurityProtocol = SecurityProtocolType.Tls12
             Dim myResponse As WebResponse = myRequest.GetResponse()
 

@@ -46,7 +46,7 @@ Public Class frmMain
 
     Private Sub frmMain_Shown(sender As Object, e As EventArgs) Handles Me.Shown
         Try
-            If Not AutoRun Then
+            If Not AutoRun AndAlso Not IsDisposed Then
                 ' Lets the form finish painting before SelbstUpdate blocks on its check and
                 ' possible message box.
                 Application.DoEvents()

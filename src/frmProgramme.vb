@@ -112,26 +112,26 @@ Public Class frmProgramme
             PrimaryProgramme.Add(63)
 
             For Each sItem In PrimaryProgramme
-                If Programme.ContainsKey(sItem) Then
+                If Not IsNothing(Programme.GetByID(sItem)) Then
                     drChild = dtProgramme.NewRow
                     drChild("ID") = sItem
-                    drChild("Programm") = Programme(sItem).Name
-                    drChild("Beschreibung") = Programme(sItem).BeschreibungKurz
-                    drChild("Installiert") = Programme(sItem).Version_Lokal
-                    drChild("Verfügbar") = Programme(sItem).Version_Online
+                    drChild("Programm") = Programme.GetByID(sItem).bezeichnung
+                    drChild("Beschreibung") = Programme.GetByID(sItem).beschreibungkurz
+                    drChild("Installiert") = Programme.GetByID(sItem).VersionLokal
+                    drChild("Verfügbar") = Programme.GetByID(sItem).VersionOnline
                     dtProgramme.Rows.Add(drChild)
                 End If
             Next
 
-            For Each sItem In Programme.Keys
+            For Each sItem In Programme.Select(Function(p) p.id)
                 ' Skips the IDs already added, so no product appears twice.
                 If Not PrimaryProgramme.Contains(sItem) Then
                     drChild = dtProgramme.NewRow
                     drChild("ID") = sItem
-                    drChild("Programm") = Programme(sItem).Name
-                    drChild("Beschreibung") = Programme(sItem).BeschreibungKurz
-                    drChild("Installiert") = Programme(sItem).Version_Lokal
-                    drChild("Verfügbar") = Programme(sItem).Version_Online
+                    drChild("Programm") = Programme.GetByID(sItem).bezeichnung
+                    drChild("Beschreibung") = Programme.GetByID(sItem).beschreibungkurz
+                    drChild("Installiert") = Programme.GetByID(sItem).VersionLokal
+                    drChild("Verfügbar") = Programme.GetByID(sItem).VersionOnline
                     dtProgramme.Rows.Add(drChild)
                 End If
             Next
@@ -260,7 +260,7 @@ Public Class frmProgramme
                 End If
 
                 ' Every row ID was taken from Programme's keys, so this lookup finds an entry.
-                If Not Programme(dgvRow.Cells("ID").Value).IsPlugin Then
+                If Programme.GetByID(dgvRow.Cells("ID").Value).kategorie <> Programm_Kategorie.Plugin Then
                     dgvRow.Cells("Programm").Style.Font = New Font(DefaultFont, FontStyle.Bold)
                 End If
 

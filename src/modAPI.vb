@@ -49,7 +49,7 @@ Module modAPI
         APICall = "/" + APICall
       End If
 
-      webreq = DirectCast(WebRequest.Create(Domain + APICall), HttpWebRequest)
+      webreq = DirectCast(Net.WebRequest.Create(Domain + APICall), HttpWebRequest)
 
       webreq.Method = "GET"
 
@@ -175,7 +175,7 @@ Module modAPI
     Try
       Dim ser As New System.Web.Script.Serialization.JavaScriptSerializer()
       ' Plug-in category only, with id 80 left out.
-      Dim getteil As String = "?filter=kategorie,eq," & CInt(Kategorie_Programm.Plugin) & "&filter=id,nin,80&include=id,bezeichnung,beschreibungkurz,beschreibunglang,urlprodukt,urlknowledgebase,anmeldung,kategorie,zusatzpfad,dateiname"
+      Dim getteil As String = "?filter=kategorie,eq," & CInt(Programm_Kategorie.Plugin) & "&filter=id,nin,80&include=id,bezeichnung,beschreibungkurz,beschreibunglang,urlprodukt,urlknowledgebase,anmeldung,kategorie,zusatzpfad,dateiname"
       getteil = WebRequestGet(APICall:=CallFromResourceType(Resource:=ResourceType.Programm) & getteil)
 
       If getteil.Length > 0 Then

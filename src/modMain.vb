@@ -389,7 +389,7 @@ Module modMain
                 .dateiname = "WWS.mdb",
                  .prioritaet = GetProgrammPrioritaet(.id),
                 .beschreibunglang = "Wenn Sie ein Update durchführen, muss auch ein Datenbankupdate erfolgen, damit die benötigten bzw. fehlenden Tabellen und Spalten zur SQL-Datenbank hinzugefügt werden."}
-            DBWWS1.VersionAPI.Released = New clAPIVersion With {.art = ProgrammVersionsArt.Release, .ftppfad = "Warenwirtschaft/Datenbank/mdb.zip"}
+            DBWWS1.VersionAPI.Released = New clAPIVersion With {.art = Version_Art.Veröffentlicht, .ftppfad = "Warenwirtschaft/Datenbank/mdb.zip"}
             Programme.Add(DBWWS1)
 
             'Neuinstallation/Hauptprogramm
