@@ -117,7 +117,7 @@ Public Class frmProgramme
                     drChild("ID") = sItem
                     drChild("Programm") = Programme.GetByID(sItem).bezeichnung
                     drChild("Beschreibung") = Programme.GetByID(sItem).beschreibungkurz
-                    drChild("Installiert") = Programme.GetByID(sItem).VersionLokal
+                    drChild("Installiert") = If(Programme.GetByID(sItem).VersionLokal, New Version(0, 0, 0, 0))
                     drChild("Verfügbar") = Programme.GetByID(sItem).VersionOnline
                     dtProgramme.Rows.Add(drChild)
                 End If
@@ -130,7 +130,7 @@ Public Class frmProgramme
                     drChild("ID") = sItem
                     drChild("Programm") = Programme.GetByID(sItem).bezeichnung
                     drChild("Beschreibung") = Programme.GetByID(sItem).beschreibungkurz
-                    drChild("Installiert") = Programme.GetByID(sItem).VersionLokal
+                    drChild("Installiert") = If(Programme.GetByID(sItem).VersionLokal, New Version(0, 0, 0, 0))
                     drChild("Verfügbar") = Programme.GetByID(sItem).VersionOnline
                     dtProgramme.Rows.Add(drChild)
                 End If

@@ -49,11 +49,12 @@ Public Class RegelnTests
 
   <Fact>
   Public Sub LoadPfade_PluginModuleNetUndDatenbank()
+    WWSOrdner()
     Timestamp = "20261215_010203"
     Dim plugin As New clProgramm With {.id = 101, .kategorie = Programm_Kategorie.Plugin, .zusatzpfad = "Etiketten", .dateiname = "Etiketten.dll"}
     Assert.EndsWith("/Plugins/Etiketten/", Norm(plugin.Installationspfad))
     Assert.EndsWith("/Update/20261215_010203/Plugins/Etiketten/", Norm(Pfad(plugin, "Updatepfad")))
-    Assert.EndsWith("/Backup/Plugins/Etiketten/Etiketten_0_0_0_0_20261215_010203/", Norm(Pfad(plugin, "Backuppfad")))
+    Assert.EndsWith("/Backup/Plugins/Etiketten/Etiketten_1_2_0_0_20261215_010203/", Norm(Pfad(plugin, "Backuppfad")))
 
     Dim modul As New clProgramm With {.id = 63, .kategorie = Programm_Kategorie.ModuleNet, .zusatzpfad = "Lager", .dateiname = "Lager.dll"}
     Assert.EndsWith("/Module.NET/Lager/", Norm(modul.Installationspfad))
