@@ -52,7 +52,7 @@ Public Class frmDownload
             lblGeschcapt.Visible = True
 
             If Speicherpfad.Length + 3 > 67 Then
-                lblSpeicherort.Text = Speicherpfad.Substring(0, Speicherpfad.LastIndexOf("\", Speicherpfad.Count \ 2 + 10)) & vbNewLine & Speicherpfad.Substring(Speicherpfad.LastIndexOf("\", Speicherpfad.Count \ 2 + 10)) & "\..."
+                lblSpeicherort.Text = Speicherpfad.Substring(0, Speicherpfad.LastIndexOf(Path.DirectorySeparatorChar, Speicherpfad.Count \ 2 + 10)) & vbNewLine & Speicherpfad.Substring(Speicherpfad.LastIndexOf(Path.DirectorySeparatorChar, Speicherpfad.Count \ 2 + 10)) & "\..."
             Else
                 lblSpeicherort.Text = Speicherpfad & "\..."
             End If
@@ -175,7 +175,7 @@ Public Class frmDownload
             Abbrechen = False
             lblBitteWarten.Visible = True
             If myPath.Count + 3 > 67 Then
-                lblSpeicherort.Text = myPath.Substring(0, myPath.LastIndexOf("\", myPath.Count \ 2 + 10)) & vbNewLine & myPath.Substring(myPath.LastIndexOf("\", myPath.Count \ 2 + 10)) & "\..."
+                lblSpeicherort.Text = myPath.Substring(0, myPath.LastIndexOf(Path.DirectorySeparatorChar, myPath.Count \ 2 + 10)) & vbNewLine & myPath.Substring(myPath.LastIndexOf(Path.DirectorySeparatorChar, myPath.Count \ 2 + 10)) & "\..."
             Else
                 lblSpeicherort.Text = myPath & "\..."
             End If
@@ -197,7 +197,7 @@ Public Class frmDownload
             If myResponse.ContentLength <> 0 AndAlso myResponse.ResponseUri.AbsolutePath.EndsWith(".php") = False Then
                 Filename = HttpUtility.UrlDecode(Path.GetFileName(myResponse.ResponseUri.AbsolutePath))
                 If myPath.Count + 3 > 67 Then
-                    lblSpeicherort.Text = myPath.Substring(0, myPath.LastIndexOf("\", myPath.Count \ 2 + 10)) & vbNewLine & myPath.Substring(myPath.LastIndexOf("\", myPath.Count \ 2 + 10)) & "\..."
+                    lblSpeicherort.Text = myPath.Substring(0, myPath.LastIndexOf(Path.DirectorySeparatorChar, myPath.Count \ 2 + 10)) & vbNewLine & myPath.Substring(myPath.LastIndexOf(Path.DirectorySeparatorChar, myPath.Count \ 2 + 10)) & "\..."
                 Else
                     lblSpeicherort.Text = myPath & "\..."
                 End If

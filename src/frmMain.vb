@@ -53,7 +53,7 @@ Public Class frmMain
 
                 SelbstUpdate()
 
-                UpdateVerfügbar(True)
+                If Not IsDisposed Then UpdateVerfügbar(True)
             End If
         Catch ex As Exception
             WriteErrorLog(ex, "", True, "")
