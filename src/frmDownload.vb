@@ -162,7 +162,6 @@ Public Class frmDownload
             Dim tfertig As Boolean = False
             Dim lesen As BinaryReader
             Dim ziel As FileStream
-            Dim Filename As String = ""
             Dim zähler As Long = 0
             Dim bearbeitet As Long = 0
 
@@ -173,6 +172,8 @@ Public Class frmDownload
             Dim dGbDZsek As Integer = 0
 
             Abbrechen = False
+            ' Entpacken liest Speicherpfad und Filename: die Datei, die hier geladen wird.
+            Speicherpfad = myPath
             lblBitteWarten.Visible = True
             If myPath.Count + 3 > 67 Then
                 lblSpeicherort.Text = myPath.Substring(0, myPath.LastIndexOf(Path.DirectorySeparatorChar, myPath.Count \ 2 + 10)) & vbNewLine & myPath.Substring(myPath.LastIndexOf(Path.DirectorySeparatorChar, myPath.Count \ 2 + 10)) & "\..."

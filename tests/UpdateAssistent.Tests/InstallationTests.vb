@@ -153,4 +153,16 @@ Public Class InstallationTests
     Assert.Contains("/AUTO", Aufruf(Path.Combine(ordner, "UpdateAssistent.exe")))
     Assert.Equal(New Version(5, 1, 0, 0), Version(Path.Combine(ordner, "WWS.exe")))
   End Sub
+
+  <Fact>
+  Public Sub DwlByLink_LaedtSynchronUndEntpackt()
+    Dim ziel As String = Path.Combine(WWSOrdner(), "Download")
+    Dim link As String = "https://www.updates.example/downloads/Plugins/Shop/shop_2_0_1_0.zip"
+    Dim frm As New frmDownload(link, Path.Combine(ziel, "platzhalter.zip"))
+    Dim ergebnis As Boolean
+    Assert.Empty(Dialoge(Sub() ergebnis = frm.dwlByLink(link, ziel)))
+    Assert.True(ergebnis)
+    Assert.Equal(New Version(2, 0, 1, 0), Version(Path.Combine(ziel, "Shop.dll")))
+    Assert.False(File.Exists(Path.Combine(ziel, "shop_2_0_1_0.zip")))
+  End Sub
 End Class
