@@ -78,7 +78,7 @@ Public Class ProduktlisteTests
   End Sub
 
   <Fact>
-  Public Sub frmProgramme_AutoRunGibtDieAutoauswahlZurueck()
+  Public Sub frmProgramme_AutoRunGibtDieAutoauswahlZurueckUndInfoZeigtAlle()
     WWSOrdner()
     WWSini_prüfen()
     ProgrammeLoad()
@@ -87,5 +87,10 @@ Public Class ProduktlisteTests
     Dim texte = Dialoge(Sub() Assert.Equal(DialogResult.OK, frm.ShowDialog()))
     Assert.Empty(texte)
     Assert.Equal({-1, 1, 63, 101, 102}, frm.PIDs.OrderBy(Function(i) i))
+    AutoRun = False
+    Dim info As New frmProgramme(False)
+    Assert.Empty(Dialoge(Sub() info.Show()))
+    Assert.Equal(6, info.dgvProgramme.RowCount)
+    info.Close()
   End Sub
 End Class
