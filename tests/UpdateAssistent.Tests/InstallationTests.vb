@@ -14,7 +14,8 @@ Public Class InstallationTests
   ''' <summary>The stand-ins record their command line in "&lt;file&gt;.args" once started.</summary>
   Private Shared Function Aufruf(datei As String) As String
     For i As Integer = 1 To 100
-      If File.Exists(datei & ".args") Then Return File.ReadAllText(datei & ".args")
+      ' The file may exist a moment before its text is written.
+      If File.Exists(datei & ".args") AndAlso File.ReadAllText(datei & ".args").Length > 0 Then Return File.ReadAllText(datei & ".args")
       Threading.Thread.Sleep(100)
     Next
     Return ""
