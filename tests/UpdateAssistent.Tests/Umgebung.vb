@@ -40,8 +40,9 @@ Module Umgebung
   End Function
 
   ''' <summary>
-  ''' Runs aktion and answers each modal dialog it opens with the
-  ''' next of antworten (frmDownload and frmProgramme close by themselves); a dialog beyond them is cancelled. Returns the texts of the dialogs.
+  ''' Runs aktion and answers each modal dialog it opens with the next of antworten (frmDownload
+  ''' and frmProgramme close by themselves); a dialog beyond them is cancelled, so that the test
+  ''' fails instead of hanging. Returns the texts of the dialogs.
   ''' </summary>
   Function Dialoge(aktion As Action, ParamArray antworten As Action(Of Form)()) As List(Of String)
     Dim texte As New List(Of String)
