@@ -153,7 +153,8 @@ Module UpdateServer
 
   ''' <summary>Zip of the version whose ftppfad is asked for: its "dateien", else the program's dateiname.</summary>
   Private Function Zip(ftppfad As String) As Byte()
-    Dim v = Tabelle("versionen").First(Function(r) String.Equals(Wert(r, "ftppfad"), ftppfad, StringComparison.OrdinalIgnoreCase))
+    Dim v = Tabelle("versionen").FirstOrDefault(Function(r) String.Equals(Wert(r, "ftppfad"), ftppfad, StringComparison.OrdinalIgnoreCase))
+    If v Is Nothing Then Throw New KeyNotFoundException(ftppfad)
     Dim version As New Version(CInt(v("hauptversion")), CInt(v("nebenversion")), CInt(v("buildversion")), CInt(v("revisionsversion")))
     Dim dateien As IEnumerable = If(v.ContainsKey("dateien"), v("dateien"),
       Tabelle("programme").Where(Function(p) Wert(p, "id") = Wert(v, "programmid")).Select(Function(p) p("dateiname")))
