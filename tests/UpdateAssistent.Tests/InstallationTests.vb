@@ -21,13 +21,13 @@ Public Class InstallationTests
     Return ""
   End Function
 
-  Private Shared Function Installiere(ordner As String, ParamArray pids As Integer()) As Boolean
+  ''' <summary>Loads the list as the start does and runs UpdateStarten, answering its dialogs.</summary>
+  Private Shared Function Installiere(pids As Integer(), ByRef texte As List(Of String), ParamArray antworten As Action(Of Form)()) As Boolean
     WWSini_prüfen()
     ProgrammeLoad()
-    Setze("HatWartungsvertrag", True)
     Dim ergebnis As Boolean
     Dim frm As New frmMain
-    Assert.Empty(Dialoge(Sub() ergebnis = frm.UpdateStarten(pids.ToList())))
+    texte = Dialoge(Sub() ergebnis = frm.UpdateStarten(pids.ToList()), antworten)
     Return ergebnis
   End Function
 
@@ -35,7 +35,10 @@ Public Class InstallationTests
   Public Sub Installieren_HinterDerPruefungMitSicherungUndSqlPumpe()
     Dim ordner As String = WWSOrdner("/DEBUG")
     ReadParameter()
-    Assert.True(Installiere(ordner, 1, 102, -1))
+    Setze("HatWartungsvertrag", True)
+    Dim texte As List(Of String) = Nothing
+    Assert.True(Installiere({1, 102, -1}, texte))
+    Assert.Empty(texte)
     Assert.Equal(New Version(5, 2, 0, 0), Version(Path.Combine(ordner, "WWS.exe")))
     Assert.Equal(New Version(2, 0, 1, 0), Version(Path.Combine(ordner, "Plugins", "Shop", "Shop.dll")))
     Assert.Equal(New Version(1, 1, 0, 0), Version(Path.Combine(ordner, "SqlPumpe.exe")))
@@ -58,15 +61,12 @@ Public Class InstallationTests
   Public Sub Datenbank_OhneSQLAnmeldungFragtFrmSQLLogin()
     Dim ordner As String = WWSOrdner()
     File.Delete(Path.Combine(ordner, "DB", "SQLAnmel.TXT"))
-    WWSini_prüfen()
-    ProgrammeLoad()
     Setze("HatWartungsvertrag", True)
-    Dim frm As New frmMain
-    Dim texte = Dialoge(Sub() Assert.True(frm.UpdateStarten(New List(Of Integer) From {-1})),
-                        Sub(f)
-                          CType(f, frmSQLLogin).txtUser.Text = "admin"
-                          f.DialogResult = DialogResult.OK
-                        End Sub)
+    Dim texte As List(Of String) = Nothing
+    Assert.True(Installiere({-1}, texte, Sub(f)
+                                          CType(f, frmSQLLogin).txtUser.Text = "admin"
+                                          f.DialogResult = DialogResult.OK
+                                        End Sub))
     Assert.Equal({"frmSQLLogin"}, texte)
     Assert.Contains("-user:admin -pass:geheim", Aufruf(Path.Combine(ordner, "SqlPumpe.exe")))
   End Sub
@@ -75,7 +75,10 @@ Public Class InstallationTests
   Public Sub NoBackup_LoeschtStattZuSichern()
     Dim ordner As String = WWSOrdner("/NOBACKUP")
     ReadParameter()
-    Assert.True(Installiere(ordner, 1))
+    Setze("HatWartungsvertrag", True)
+    Dim texte As List(Of String) = Nothing
+    Assert.True(Installiere({1}, texte))
+    Assert.Empty(texte)
     Assert.Equal(New Version(5, 2, 0, 0), Version(Path.Combine(ordner, "WWS.exe")))
     Assert.False(Directory.Exists(Path.Combine(ordner, "Backup")))
   End Sub
@@ -99,12 +102,9 @@ Public Class InstallationTests
   <Fact>
   Public Sub Installieren_OhneWartungsvertragBrichtAb()
     Dim ordner As String = WWSOrdner()
-    WWSini_prüfen()
-    ProgrammeLoad()
-    Dim ergebnis As Boolean = True
-    Dim frm As New frmMain
-    Assert.Equal({"frmLogin"}, Dialoge(Sub() ergebnis = frm.UpdateStarten(New List(Of Integer) From {1, -1}), Knopf(DialogResult.Abort)))
-    Assert.False(ergebnis)
+    Dim texte As List(Of String) = Nothing
+    Assert.False(Installiere({1, -1}, texte, Knopf(DialogResult.Abort)))
+    Assert.Equal({"frmLogin"}, texte)
     Assert.Equal(New Version(5, 1, 0, 0), Version(Path.Combine(ordner, "WWS.exe")))
   End Sub
 
