@@ -7,6 +7,8 @@ cd "$(dirname "$0")"
 if [ -z "${DISPLAY:-}" ]; then
   exec xvfb-run -a -s "-screen 0 1280x1024x24" bash "$0" "$@"
 fi
+# Restored before the stub's proxy is set, which would stand between NuGet and its registry.
+dotnet restore tests/UpdateAssistent.Tests -v q >/dev/null
 source stubs/stub-env.sh
 start_stub 18443
 start_stub 18444 neu71
