@@ -52,7 +52,7 @@ Public Class frmProgramme
             ' The form starts with a grid 2 pixels high and grows by the header plus all row
             ' heights. It moves up by half of that to stay centred. For example, a header of 23
             ' and four rows of 22 add 111 pixels and move the form up by about 55.
-            Dim Heightaddsize As Integer = dgvProgramme.ColumnHeadersHeight + dgvProgramme.Rows.GetRowsHeight(DataGridViewElementStates.None)
+            Dim Heightaddsize As Integer = dgvProgramme.ColumnHeadersHeight + dgvProgramme.Rows.GetRowsHeight(DataGridViewElementStates.Visible)
 
             Me.Height += Heightaddsize
             Me.Top -= (Heightaddsize / 2)

@@ -91,6 +91,7 @@ Public Class ProduktlisteTests
     Dim info As New frmProgramme(False)
     Assert.Empty(Dialoge(Sub() info.Show()))
     Assert.Equal(6, info.dgvProgramme.RowCount)
+    Assert.Equal(6, info.dgvProgramme.DisplayedRowCount(False))
     info.Close()
   End Sub
 End Class
