@@ -613,6 +613,9 @@ Public Class frmMain
             If ID > 0 AndAlso dgv.Columns.Contains("ReleaseNotes") AndAlso e.ColumnIndex = dgv.Columns("ReleaseNotes").Index Then
                 System.Diagnostics.Process.Start("https://www.updates.example/API/versionsinfo/release-notes.php?programm=" & ID)
             End If
+            ' Mono raises no CurrentCellDirtyStateChanged for a check box: a click on it only
+            ' toggles the edited value, and this event too comes before the commit.
+            If dgv.Columns(e.ColumnIndex).Name = "Auswahl" Then dgv_CurrentCellDirtyStateChanged(sender, e)
         End If
     End Sub
 
@@ -638,9 +641,9 @@ Public Class frmMain
     Private Sub dgv_CurrentCellDirtyStateChanged(sender As Object, e As EventArgs) Handles dgvUpdate.CurrentCellDirtyStateChanged, dgvProgramme.CurrentCellDirtyStateChanged
         Try
             Dim dgv As DataGridView = sender
-            ' Raised as the cell becomes dirty, before the edit is committed. A product row whose
-            ' Auswahl reads False here re-checks the database row in dgvUpdate. The database row
-            ' itself never triggers this.
+            ' Raised as the cell becomes dirty (under Mono called by dgv_CellContentClick), before
+            ' the edit is committed. A product row whose Auswahl reads False here re-checks the
+            ' database row in dgvUpdate. The database row itself never triggers this.
             If dgv.CurrentRow.Cells("Auswahl").Value = False AndAlso dgv.CurrentRow.Cells("ID").Value <> -1 Then
                 'Prüfen ob Datenbank-Update angewählt werden muss
                 For Each dgvRow As DataGridViewRow In dgvUpdate.Rows

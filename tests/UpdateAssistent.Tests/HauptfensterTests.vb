@@ -61,8 +61,13 @@ Public Class HauptfensterTests
 
     frm.btnKeins.PerformClick()
     Dim oben = Zeilen(frm.dgvUpdate)
-    frm.dgvUpdate.CurrentCell = oben(57).Cells("Auswahl")
-    GetType(frmMain).GetMethod("dgv_CurrentCellDirtyStateChanged", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(frm, {frm.dgvUpdate, EventArgs.Empty})
+    ' A click on the product's box, through the grid's own mouse handling in the order Mono delivers it.
+    Dim box = frm.dgvUpdate.GetCellDisplayRectangle(0, oben(57).Index, False)
+    Dim maus As New MouseEventArgs(MouseButtons.Left, 1, box.X + box.Width \ 2, box.Y + box.Height \ 2, 0)
+    For Each ereignis In {"OnMouseDown", "OnMouseClick", "OnMouseUp"}
+      GetType(DataGridView).GetMethod(ereignis, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(frm.dgvUpdate, {maus})
+    Next
+    Assert.True(CBool(oben(57).Cells("Auswahl").EditedFormattedValue))
     Assert.True(CBool(oben(-1).Cells("Auswahl").Value))
     frm.Close()
   End Sub
