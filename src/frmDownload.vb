@@ -158,10 +158,12 @@ Public Class frmDownload
     End Sub
 
     Public Function dwlByLink(myLink As String, myPath As String, Optional entpackdauer As Byte = 30) As Boolean
+        ' Outside the Try, so that Finally closes them whether the download ends or fails.
+        Dim ziel As FileStream = Nothing
+        Dim myResponse As WebResponse = Nothing
         Try
             Dim tfertig As Boolean = False
             Dim lesen As BinaryReader
-            Dim ziel As FileStream
             Dim zähler As Long = 0
             Dim bearbeitet As Long = 0
 
@@ -190,13 +192,13 @@ Public Class frmDownload
 
             Dim myRequest As WebRequest = Net.WebRequest.Create(myLink)
             ServicePointManager.SecurityProtocol = SecurityProtocolType.Tls12
-            Dim myResponse As WebResponse = myRequest.GetResponse()
+            myResponse = myRequest.GetResponse()
 
             Dim myStream As Stream = myResponse.GetResponseStream()
             lesen = New BinaryReader(myStream)
 
             If myResponse.ContentLength <> 0 AndAlso myResponse.ResponseUri.AbsolutePath.EndsWith(".php") = False Then
-                Filename = HttpUtility.UrlDecode(Path.GetFileName(myResponse.ResponseUri.AbsolutePath))
+                Filename = Path.GetFileName(HttpUtility.UrlDecode(myResponse.ResponseUri.AbsolutePath))
                 If myPath.Count + 3 > 67 Then
                     lblSpeicherort.Text = myPath.Substring(0, myPath.LastIndexOf(Path.DirectorySeparatorChar, myPath.Count \ 2 + 10)) & vbNewLine & myPath.Substring(myPath.LastIndexOf(Path.DirectorySeparatorChar, myPath.Count \ 2 + 10)) & "\..."
                 Else
@@ -208,14 +210,14 @@ Public Class frmDownload
                 dGbZeit = Now.AddSeconds(1)
 
 
-                ProgressBar1.Maximum = myResponse.ContentLength
+                ProgressBar1.Maximum = myResponse.ContentLength \ 1024
                 ProgressBar1.Value = 0
 
                 For zähler = 1 To myResponse.ContentLength
                     ziel.WriteByte(lesen.ReadByte())
 
                     If zähler Mod 1024 = 0 Then   '(bei jedem kiB zum Beispiel)
-                        ProgressBar1.Value = zähler
+                        ProgressBar1.Value = zähler \ 1024
                         If myResponse.ContentLength > 3000000000 Then   'GB
                             lblStatus.Text = "(" & (Math.Round(zähler / 1073741824, 2)).ToString("0.00") & " GiB von " & (Math.Round(myResponse.ContentLength / 1073741824, 2)).ToString("0.00") & " GiB)"
                         ElseIf myResponse.ContentLength > 3000000 Then  'MB
@@ -256,7 +258,7 @@ Public Class frmDownload
 
                             If dGbGeschwindigkeit > 1024 Then
                                 lblGeschwindigkeit.Text = Math.Round(dGbGeschwindigkeit / 1024, 2) & " MiB/sek"
-                            ElseIf dGbGeschwindigkeit < 0 Then
+                            ElseIf dGbGeschwindigkeit < 1 Then
                                 lblGeschwindigkeit.Text = Math.Floor(dGbGeschwindigkeit * 1024) & "  B/sek"
                             Else
                                 lblGeschwindigkeit.Text = Math.Floor(dGbGeschwindigkeit) & " KiB/sek"
@@ -298,9 +300,12 @@ Public Class frmDownload
 
             dwlByLink = tfertig
         Catch ex As Exception
+            TryCast(ex, WebException)?.Response?.Close()
             MessageBox.Show("Es ist ein Fehler beim herunterladen der Datei aufgetreten." & vbNewLine & "Bitte versuchen Sie es erneut.", "Fehlerhafter download!", MessageBoxButtons.OK, MessageBoxIcon.Information)
             dwlByLink = False
         Finally
+            ziel?.Close()
+            myResponse?.Close()
             Me.Cursor = Cursors.Default
         End Try
     End Function
@@ -373,7 +378,7 @@ Public Class frmDownload
 
                     tSecRestDauer = Now.Second
                     Do Until Now >= tEndTime
-                        If Now.Second > tSecRestDauer Then
+                        If Now.Second <> tSecRestDauer Then
                             If lblDateiwirdgeladen.Text.Contains(" . . .") Then
                                 lblDateiwirdgeladen.Text = "bis die Dateien entpackt sind"
                             End If

@@ -161,8 +161,15 @@ Public Class InstallationTests
     Dim link As String = "https://www.updates.example/downloads/Plugins/Shop/shop_2_0_1_0.zip"
     Dim frm As New frmDownload(link, Path.Combine(ziel, "platzhalter.zip"))
     Dim ergebnis As Boolean
-    Assert.Empty(Dialoge(Sub() ergebnis = frm.dwlByLink(link, ziel)))
-    Assert.True(ergebnis)
+    ' Each call, failed or not, must give its connection back: with two allowed per server, a
+    ' later call would otherwise wait until it times out.
+    For i As Integer = 1 To 2
+      Assert.Single(Dialoge(Sub() Assert.False(frm.dwlByLink(link.Replace("shop_2_0_1_0", "gibt_es_nicht"), ziel)), Knopf(DialogResult.OK)))
+    Next
+    For i As Integer = 1 To 3
+      Assert.Empty(Dialoge(Sub() ergebnis = frm.dwlByLink(link, ziel)))
+      Assert.True(ergebnis)
+    Next
     Assert.Equal(New Version(2, 0, 1, 0), Version(Path.Combine(ziel, "Shop.dll")))
     Assert.False(File.Exists(Path.Combine(ziel, "shop_2_0_1_0.zip")))
   End Sub
