@@ -494,8 +494,8 @@ Public Class clProgramm
     End If
 
     For Each entry As String In Directory.GetFileSystemEntries(sourceDirName)
-      If Not Path.GetExtension(entry) = "" Then
-        File.Copy(entry, Path.Combine(destDirName, Path.GetFileName(entry)))
+      If Not Path.GetExtension(entry) = "" AndAlso File.Exists(entry) Then
+        File.Copy(entry, Path.Combine(destDirName, Path.GetFileName(entry)), True)
       Else
         If Directory.Exists(entry) Then
           CopyFilesAndSubFiles(entry, Path.Combine(destDirName, Path.GetFileName(entry)))

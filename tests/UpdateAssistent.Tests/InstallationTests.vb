@@ -72,6 +72,19 @@ Public Class InstallationTests
   End Sub
 
   <Fact>
+  Public Sub Datenbank_FehlschlagSpieltDieSicherungZurueck()
+    Dim ordner As String = WWSOrdner()
+    ' Stands for a file in use: Mono copies onto a folder into it, and there a folder is in the way.
+    Directory.CreateDirectory(Path.Combine(ordner, "DB", "wws.xdb", "wws.xdb"))
+    Setze("HatWartungsvertrag", True)
+    Dim texte As List(Of String) = Nothing
+    Installiere({-1}, texte, Knopf(DialogResult.Cancel))
+    ' The backup holds a copy of WWS.mdb, which is still in place: restoring it must overwrite it.
+    Assert.Single(texte)
+    Assert.StartsWith("Das Update für das Programm ""Datenbank (WWS)"" konnte nicht eingespielt werden", texte(0))
+  End Sub
+
+  <Fact>
   Public Sub NoBackup_LoeschtStattZuSichern()
     Dim ordner As String = WWSOrdner("/NOBACKUP")
     ReadParameter()
