@@ -475,8 +475,10 @@ Public Class frmMain
                         End If
                     Else
                         If HatAuswahl Then
-                            dgvRow.Cells("Installiert").Style.BackColor = Color.LightGray
-                            dgvRow.Cells("Installiert").Style.ForeColor = Color.Gray
+                            If dgv.Columns.Contains("Installiert") Then
+                                dgvRow.Cells("Installiert").Style.BackColor = Color.LightGray
+                                dgvRow.Cells("Installiert").Style.ForeColor = Color.Gray
+                            End If
                             dgvRow.Cells("Version").Style.BackColor = Color.LightGray
                             dgvRow.Cells("Version").Style.ForeColor = Color.Gray
                         ElseIf dgv.Columns.Contains("Installiert") Then
@@ -642,9 +644,10 @@ Public Class frmMain
         Try
             Dim dgv As DataGridView = sender
             ' Raised as the cell becomes dirty (under Mono called by dgv_CellContentClick), before
-            ' the edit is committed. A product row whose Auswahl reads False here re-checks the
-            ' database row in dgvUpdate. The database row itself never triggers this.
-            If dgv.CurrentRow.Cells("Auswahl").Value = False AndAlso dgv.CurrentRow.Cells("ID").Value <> -1 Then
+            ' the edit is committed, and again as it is committed. A product row whose box shows
+            ' checked re-checks the database row in dgvUpdate; unchecking one leaves it. The
+            ' database row itself never triggers this.
+            If dgv.CurrentRow.Cells("Auswahl").EditedFormattedValue = True AndAlso dgv.CurrentRow.Cells("ID").Value <> -1 Then
                 'Prüfen ob Datenbank-Update angewählt werden muss
                 For Each dgvRow As DataGridViewRow In dgvUpdate.Rows
                     If dgvRow.Cells("ID").Value = -1 Then

@@ -339,20 +339,20 @@ Public Class frmProgramme
         Try
             FormatRowCells()
 
-            AutoAuswahl()
+            If Auswahl Then AutoAuswahl()
         Catch ex As Exception
 
         End Try
     End Sub
 
     ''' <summary>
-    ''' This event fires before a checkbox edit is committed, so a value still False means the box
-    ''' is being checked. Checking any product row other than ID -1 therefore also checks the
-    ''' database row.
+    ''' This event fires before a checkbox edit is committed and again as it is committed, so the
+    ''' box's shown value tells whether it is being checked. Checking any product row other than
+    ''' ID -1 therefore also checks the database row; unchecking one leaves it.
     ''' </summary>
     Private Sub dgvProgramme_CurrentCellDirtyStateChanged(sender As Object, e As EventArgs) Handles dgvProgramme.CurrentCellDirtyStateChanged
         Try
-            If dgvProgramme.CurrentRow.Cells("Auswahl").Value = False Then
+            If dgvProgramme.CurrentRow.Cells("Auswahl").EditedFormattedValue = True Then
                 If dgvProgramme.CurrentRow.Cells("ID").Value <> -1 Then
                     For Each dgvRow As DataGridViewRow In dgvProgramme.Rows
                         If dgvRow.Cells("ID").Value = -1 Then

@@ -90,6 +90,7 @@ Public Class ProduktlisteTests
     AutoRun = False
     Dim info As New frmProgramme(False)
     Assert.Empty(Dialoge(Sub() info.Show()))
+    Assert.Empty(Dialoge(Sub() info.dgvProgramme.Sort(info.dgvProgramme.Columns("Programm"), ComponentModel.ListSortDirection.Ascending)))
     Assert.Equal(6, info.dgvProgramme.RowCount)
     Assert.Equal(6, info.dgvProgramme.DisplayedRowCount(False))
     info.Close()
