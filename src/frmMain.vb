@@ -24,10 +24,10 @@ Public Class frmMain
                 dgvLadeProgramme()
 
                 ' AutoRun skips every dialog except the ones inside the called methods. It
-                ' installs whatever dgvAutoAuswahl checked and then closes.
+                ' installs whatever dgvAutoAuswahl checked and then closes; after a self-update
+                ' the new instance it started installs them instead.
                 If AutoRun Then
-                    SelbstUpdate()
-                    UpdateStarten(GetdgvAuswahlPIDS)
+                    If Not SelbstUpdate() Then UpdateStarten(GetdgvAuswahlPIDS)
                     Me.Close()
                 Else
                     SetInfoText(-1, True)
@@ -63,12 +63,12 @@ Public Class frmMain
 
     ''' <summary>
     ''' Whenever a newer assistant exists, the form closes at the end. This happens even if the user
-    ''' answers No or the update fails.
+    ''' answers No or the update fails. Returns True when the new assistant was started.
     ''' </summary>
-    Sub SelbstUpdate()
+    Function SelbstUpdate() As Boolean
         Try
             'Timestamp erzeugen
-            Timestamp = Now.ToString("yyyyMMdd_hhmmss")
+            Timestamp = Now.ToString("yyyyMMdd_HHmmss")
 
             Dim Programm = GetProgrammUpdateAssistent()
             If Programm.UpdateVorhanden Then
@@ -82,9 +82,10 @@ Public Class frmMain
                         Dim Verzeichnis As String = Path.Combine(Application.StartupPath, "Update", Timestamp)
                         If Directory.Exists(Verzeichnis) Then Directory.Delete(Verzeichnis, True)
 
-                        ' Starts the assistant from its install path with this process's command
-                        ' line, so the new instance sees the same arguments.
-                        Process.Start(Path.Combine(Programm.Installationspfad, Programm.dateiname), Environment.CommandLine)
+                        ' Starts the assistant from its install path with this process's arguments
+                        ' (without the program path), so the new instance sees the same arguments.
+                        Process.Start(Path.Combine(Programm.Installationspfad, Programm.dateiname), String.Join(" ", Environment.GetCommandLineArgs().Skip(1).Select(Function(a) """" & a & """")))
+                        SelbstUpdate = True
                     ElseIf Not AutoRun Then
                         MessageBox.Show("Update nicht möglich!" & vbNewLine & "Bitte führen Sie ein manuelles Update des Update-Assistenten durch.", "Update nicht möglich!", MessageBoxButtons.OK, MessageBoxIcon.Information)
                     End If
@@ -98,7 +99,7 @@ Public Class frmMain
 
         End Try
 
-    End Sub
+    End Function
 
     ''' <summary>
     ''' Returns True only if fewer than two product updates failed. Nothing runs and False is
@@ -112,7 +113,7 @@ Public Class frmMain
             AnzDowFeh = 0
 
             'Timestamp erzeugen
-            Timestamp = Now.ToString("yyyyMMdd_hhmmss")
+            Timestamp = Now.ToString("yyyyMMdd_HHmmss")
 
             If PIDs.Count > 0 AndAlso Login("", "", True) Then
                 ' SQL pump and database tool are updated before any product, and their result

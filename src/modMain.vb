@@ -11,9 +11,9 @@ Module modMain
     ''' </summary>
     Public ReadOnly SelectedProgrammIDs As New List(Of Integer)
     ''' <summary>
-    ''' Fixed once when the module starts. "hh" is the 12-hour clock, so 13:05:09 yields "010509".
+    ''' Fixed once when the module starts. "HH" is the 24-hour clock, so 13:05:09 yields "130509".
     ''' </summary>
-    Public Timestamp As String = Now.ToString("yyyyMMdd_hhmmss")
+    Public Timestamp As String = Now.ToString("yyyyMMdd_HHmmss")
     Public AutoRun As Boolean = False
     Public AnzDowFeh As Integer = 0
     Public DarfBetaDownload As Boolean = False
