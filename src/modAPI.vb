@@ -75,6 +75,7 @@ Module modAPI
       ' The status text exists only when the server actually replied; otherwise an empty string is
       ' logged.
       WriteErrorLog(wex, If(TryCast(wex.Response, HttpWebResponse)?.StatusDescription, ""), True, "")
+      wex.Response?.Close()
       Return ""
     Catch ex As Exception
       WriteErrorLog(ex, "", True, "")

@@ -172,7 +172,7 @@ Module modMain
                                     ' connection leaves the file untouched and the values empty,
                                     ' so the DSN below is skipped and the function still returns
                                     ' True.
-                                    File.WriteAllLines(Application.StartupPath & "\wws.ini", fileLinesWWSini)
+                                    File.WriteAllLines(Application.StartupPath & "\wws.ini", fileLinesWWSini, System.Text.Encoding.Default)
                                 Catch tmpEx As Exception
                                 End Try
                             End If
