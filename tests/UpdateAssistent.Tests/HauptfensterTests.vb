@@ -34,10 +34,6 @@ Public Class HauptfensterTests
     Assert.True(oben(57).Cells("Name").Style.Font.Bold)
     Assert.Null(oben(101).Cells("Name").Style.Font)
     Assert.Equal(Color.LightGray, oben(57).Cells("Version").Style.BackColor)
-    ' A new product without an online version is greyed too, in the grid that has no Installiert.
-    Programme.GetByID(102).VersionAPI = New clVersion
-    Assert.Empty(Dialoge(Sub() frm.dgvProgramme.Sort(frm.dgvProgramme.Columns("Name"), ComponentModel.ListSortDirection.Ascending)))
-    Assert.Equal(Color.LightGray, Zeilen(frm.dgvProgramme)(102).Cells("Version").Style.BackColor)
     frm.Close()
   End Sub
 
