@@ -150,7 +150,7 @@ Public Class clProgramm
   Public ReadOnly Property Installationspfad() As String
     Get
       Dim Pfad As String
-      If id = -1 AndAlso Database_Connection.Length > 0 Then
+      If id = ProgrammIDs.Datenbank AndAlso Database_Connection.Length > 0 Then
         Pfad = Database_Connection
       Else
         Pfad = Path.Combine(Application.StartupPath, FullZusatzpfad)
@@ -286,7 +286,7 @@ Public Class clProgramm
       Else
         _Backuppfad = Path.Combine(_Backuppfad, Path.GetFileNameWithoutExtension(dateiname).Replace(" ", "_"))
       End If
-      If id = -1 Then
+      If id = ProgrammIDs.Datenbank Then
         _Backuppfad = Path.Combine(_Backuppfad, Timestamp)
       Else
         _Backuppfad = Path.Combine(_Backuppfad, Path.GetFileNameWithoutExtension(dateiname).Replace(" ", "_") & "_" & VersionToString(VersionLokal, anmeldung).Replace(".", "_") & "_" & Timestamp)
@@ -346,7 +346,7 @@ Public Class clProgramm
       ' Download und Backup
       If Download() AndAlso Backup() Then
         If UpdateEinspielen() Then
-          If id = -1 Then
+          If id = ProgrammIDs.Datenbank Then
             DBErweitern()
           End If
           Updateerfolgreich = True
@@ -439,7 +439,7 @@ Public Class clProgramm
           End If
         Next
         If Not NoBackup Then
-          If id = -1 Then
+          If id = ProgrammIDs.Datenbank Then
             'Bei der Datenbank zusätzlich die DB-Datei sichern
             If File.Exists(Path.Combine(Installationspfad, dateiname)) Then
               File.Copy(Path.Combine(Installationspfad, dateiname), Path.Combine(Backuppfad, dateiname))

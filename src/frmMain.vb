@@ -30,7 +30,7 @@ Public Class frmMain
                     If Not SelbstUpdate() Then UpdateStarten(GetdgvAuswahlPIDS)
                     Me.Close()
                 Else
-                    SetInfoText(-1, True)
+                    SetInfoText(ProgrammIDs.Datenbank, True)
 
                     If DarfBetaDownload Then ckbBeta.Visible = True
                 End If
@@ -126,11 +126,11 @@ Public Class frmMain
                 For Each PID As Integer In PIDs
                     ' Products run in the order of PIDs, so a database update appended last by
                     ' GetdgvAuswahlPIDS runs after all selected products.
-                    If AnzDowFeh >= 2 Then Exit For
+                    If AnzDowFeh >= AnzDowFehErlaubt Then Exit For
                     If Not Programme.GetByID(PID).Update Then AnzDowFeh = AnzDowFeh + 1
                 Next
 
-                If AnzDowFeh < 2 Then
+                If AnzDowFeh < AnzDowFehErlaubt Then
                     UpdateStarten = True
 
                     Dim Verzeichnis As String = Path.Combine(Application.StartupPath, "Update", Timestamp)
@@ -305,9 +305,9 @@ Public Class frmMain
 
             ' An empty selection is returned without asking. Answering Yes appends -1 at the end,
             ' so the database update runs last.
-            If GetdgvAuswahlPIDS.Count > 0 AndAlso Not GetdgvAuswahlPIDS.Contains(-1) Then
+            If GetdgvAuswahlPIDS.Count > 0 AndAlso Not GetdgvAuswahlPIDS.Contains(ProgrammIDs.Datenbank) Then
                 If MessageBox.Show("Sie haben das Datenbank-Update NICHT ausgewählt." & vbNewLine & vbNewLine & "Ist die Datenbank nicht auf dem aktuellsten Stand, kann dies im schlimmsten Fall zu irreparablen Schäden in der Datenbank führen." & vbNewLine & vbNewLine & "Möchten Sie das Datenbank-Update mit ausführen?", "ACHTUNG!", MessageBoxButtons.YesNo, MessageBoxIcon.Warning) = DialogResult.Yes Then
-                    GetdgvAuswahlPIDS.Add(-1)
+                    GetdgvAuswahlPIDS.Add(ProgrammIDs.Datenbank)
                 End If
             End If
         Catch ex As Exception
@@ -336,7 +336,7 @@ Public Class frmMain
             For Each prg As clProgramm In Programme
                 Dim drUp As DataRow, drNeu As DataRow
 
-                If prg.id = -1 OrElse Not IsNothing(prg.VersionLokal) AndAlso prg.VersionLokal <> New Version(0, 0, 0, 0) Then
+                If prg.id = ProgrammIDs.Datenbank OrElse Not IsNothing(prg.VersionLokal) AndAlso prg.VersionLokal <> New Version(0, 0, 0, 0) Then
                     'Programm lokal installiert
 
                     drUp = dtUp.NewRow
@@ -395,7 +395,7 @@ Public Class frmMain
         Try
             If dgv.Columns.Contains("Auswahl") And dgv.Columns.Contains("ID") Then
                 For Each dgvRow As DataGridViewRow In dgv.Rows
-                    If dgvRow.Cells("ID").Value <> -1 AndAlso dgv.Columns.Contains("Installiert") AndAlso dgvRow.Cells("Installiert").Value.CompareTo(dgvRow.Cells("Version").Value) >= 0 Then
+                    If dgvRow.Cells("ID").Value <> ProgrammIDs.Datenbank AndAlso dgv.Columns.Contains("Installiert") AndAlso dgvRow.Cells("Installiert").Value.CompareTo(dgvRow.Cells("Version").Value) >= 0 Then
                         dgvRow.Cells("Auswahl").Value = False
                     Else
                         dgvRow.Cells("Auswahl").Value = True
@@ -436,7 +436,7 @@ Public Class frmMain
 
             For Each dgvRow As DataGridViewRow In dgv.Rows
                 'Zelleigenschaften ändern
-                If dgvRow.Cells("ID").Value = -1 Then
+                If dgvRow.Cells("ID").Value = ProgrammIDs.Datenbank Then
                     ' Clears both versions of the database row so it shows none. Only dgvUpdate
                     ' holds ID -1, so the Installiert column exists here.
                     dgvRow.Cells("Installiert").Value = DBNull.Value
@@ -648,10 +648,10 @@ Public Class frmMain
             ' the edit is committed, and again as it is committed. A product row whose box shows
             ' checked re-checks the database row in dgvUpdate; unchecking one leaves it. The
             ' database row itself never triggers this.
-            If dgv.CurrentRow.Cells("Auswahl").EditedFormattedValue = True AndAlso dgv.CurrentRow.Cells("ID").Value <> -1 Then
+            If dgv.CurrentRow.Cells("Auswahl").EditedFormattedValue = True AndAlso dgv.CurrentRow.Cells("ID").Value <> ProgrammIDs.Datenbank Then
                 'Prüfen ob Datenbank-Update angewählt werden muss
                 For Each dgvRow As DataGridViewRow In dgvUpdate.Rows
-                    If dgvRow.Cells("ID").Value = -1 Then
+                    If dgvRow.Cells("ID").Value = ProgrammIDs.Datenbank Then
                         If dgvRow.Cells("Auswahl").Value = False Then
                             dgvRow.Cells("Auswahl").Value = True
                         End If

@@ -106,7 +106,7 @@ Public Class frmProgramme
 
             ' ID -1, the database update, is listed first, then 1, 57 and 63 in this order. Each
             ' appears only if Programme contains it.
-            PrimaryProgramme.Add(-1)
+            PrimaryProgramme.Add(ProgrammIDs.Datenbank)
             PrimaryProgramme.Add(1)
             PrimaryProgramme.Add(57)
             PrimaryProgramme.Add(63)
@@ -176,7 +176,7 @@ Public Class frmProgramme
             For Each dgvRow As DataGridViewRow In dgvProgramme.Rows
                 ' The database row is always preselected. Other rows are preselected only when the
                 ' installed version is lower than the available one.
-                If dgvRow.Cells("ID").Value <> -1 Then
+                If dgvRow.Cells("ID").Value <> ProgrammIDs.Datenbank Then
                     If dgvRow.Cells("Installiert").Value.CompareTo(dgvRow.Cells("Verfügbar").Value) < 0 Then
                         dgvRow.Cells("Auswahl").Value = True
                     Else
@@ -248,7 +248,7 @@ Public Class frmProgramme
 
             For Each dgvRow As DataGridViewRow In dgvProgramme.Rows
                 ' Clearing these cells also keeps row -1 out of every later version comparison.
-                If dgvRow.Cells("ID").Value = -1 Then
+                If dgvRow.Cells("ID").Value = ProgrammIDs.Datenbank Then
                     ' Installiert und Verfügbar nicht anzeigen bei "Datenbank-Struktur".
                     dgvRow.Cells("Installiert").Value = DBNull.Value
                     dgvRow.Cells("Verfügbar").Value = DBNull.Value
@@ -314,11 +314,11 @@ Public Class frmProgramme
             If PIDs.Count > 0 Then
                 ' If the database row was left out, the user is asked once. Answering No keeps the
                 ' selection without it.
-                If Not PIDs.Contains(-1) Then
+                If Not PIDs.Contains(ProgrammIDs.Datenbank) Then
                     If MessageBox.Show("Sie haben das Datenbank-Update NICHT ausgewählt." & vbCrLf & vbCrLf &
                                         "Ist die Datenbank nicht auf dem aktuellsten Stand, kann dies im schlimmsten Fall zu irreparablen Schäden in der Datenbank führen." & vbCrLf & vbCrLf &
                                         "Möchten Sie das Datenbank-Update mit ausführen?", "ACHTUNG!", MessageBoxButtons.YesNo, MessageBoxIcon.Exclamation) = DialogResult.Yes Then
-                        PIDs.Add(-1)
+                        PIDs.Add(ProgrammIDs.Datenbank)
                     End If
                 End If
 
@@ -353,9 +353,9 @@ Public Class frmProgramme
     Private Sub dgvProgramme_CurrentCellDirtyStateChanged(sender As Object, e As EventArgs) Handles dgvProgramme.CurrentCellDirtyStateChanged
         Try
             If dgvProgramme.CurrentRow.Cells("Auswahl").EditedFormattedValue = True Then
-                If dgvProgramme.CurrentRow.Cells("ID").Value <> -1 Then
+                If dgvProgramme.CurrentRow.Cells("ID").Value <> ProgrammIDs.Datenbank Then
                     For Each dgvRow As DataGridViewRow In dgvProgramme.Rows
-                        If dgvRow.Cells("ID").Value = -1 Then
+                        If dgvRow.Cells("ID").Value = ProgrammIDs.Datenbank Then
                             If dgvRow.Cells("Auswahl").Value = False Then dgvRow.Cells("Auswahl").Value = True
                             Exit For
                         End If

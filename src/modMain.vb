@@ -364,7 +364,7 @@ Module modMain
                                 ByVal lpszAttributes As String) As Integer
 
     Public Function GetProgrammUpdateAssistent() As clProgramm
-        Return New clProgramm(71)
+        Return New clProgramm(ProgrammIDs.UpdateAssistent)
     End Function
 
     Public Function GetProgrammSQLPumpe() As clProgramm
@@ -382,7 +382,7 @@ Module modMain
             Programme.Clear()
 
             'Das Basisprogramm Datenbank gleich zu Beginn mit einfügen
-            Dim DBWWS1 As New clProgramm With {.id = -1,
+            Dim DBWWS1 As New clProgramm With {.id = ProgrammIDs.Datenbank,
                 .bezeichnung = "Datenbank" & IIf(ODBC.Length > 0, " (" & ODBC & ")", ""),
                 .kategorie = Programm_Kategorie.Basisprogramm,
                 .zusatzpfad = "DB",
@@ -417,7 +417,7 @@ Module modMain
 
     Public Function GetProgrammPrioritaet(ProgrammID As Integer) As Integer
         Select Case ProgrammID
-            Case -1, 1, 57, 63
+            Case ProgrammIDs.Datenbank, 1, 57, 63
                 Return 2
             Case 58
                 Return 1
