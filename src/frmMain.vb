@@ -624,8 +624,7 @@ Public Class frmMain
 
     Private Sub dgv_CellClick(sender As Object, e As DataGridViewCellEventArgs) Handles dgvUpdate.CellClick, dgvProgramme.CellClick
         Dim dgv As DataGridView = sender
-        Dim dgvEvent As Integer = e.RowIndex
-        Dim _id As Integer = -2
+        Dim ID As Integer = -2
 
 
         ' Only one grid keeps a selection, matching the single info panel.
@@ -635,9 +634,9 @@ Public Class frmMain
             dgvUpdate.ClearSelection()
         End If
 
-        If dgvEvent > -1 Then
-            If dgv.Columns.Contains("ID") Then _id = dgv.Rows(dgvEvent).Cells("ID").Value
-            SetInfoText(_id, dgv.Columns.Contains("Installiert"))
+        If e.RowIndex > -1 Then
+            If dgv.Columns.Contains("ID") Then ID = dgv.Rows(e.RowIndex).Cells("ID").Value
+            SetInfoText(ID, dgv.Columns.Contains("Installiert"))
         End If
     End Sub
 

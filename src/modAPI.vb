@@ -153,8 +153,7 @@ Module modAPI
 
       If getteil.Length > 0 Then
         ser.MaxJsonLength = Int32.MaxValue
-        Dim retvalue As clAPIProgramme = Nothing
-        retvalue = ser.Deserialize(Of clAPIProgramme)(getteil)
+        Dim retvalue As clAPIProgramme = ser.Deserialize(Of clAPIProgramme)(getteil)
 
         If IsNothing(retvalue) = False Then
           If retvalue.records?.Count > 0 Then
@@ -181,8 +180,7 @@ Module modAPI
 
       If getteil.Length > 0 Then
         ser.MaxJsonLength = Int32.MaxValue
-        Dim retvalue As clAPIProgramme = Nothing
-        retvalue = ser.Deserialize(Of clAPIProgramme)(getteil)
+        Dim retvalue As clAPIProgramme = ser.Deserialize(Of clAPIProgramme)(getteil)
 
         If IsNothing(retvalue) = False Then
           If retvalue.records?.Count > 0 Then
